@@ -1,7 +1,7 @@
 Class CMath
 
     Public Shared Function Maximum(ByVal a As Integer, ByVal b As Integer) As Integer
-        Return If(a > b, a, b)
+        Return Math.Max(a, b)
     End Function
 
 End Class
