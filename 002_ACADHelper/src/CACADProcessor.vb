@@ -163,11 +163,13 @@ Class CACADProcessor
             Try
                 SpannedMsgToLog("RequestACADInstance() - Try call new ACAD instance")
                 m_AcApp = Activator.CreateInstance(oTypeAcApp, True)
+                m_bAutoCloseApp = True
             Catch exMSG2 As Exception
                 SpannedMsgToLog("RequestACADInstance() - 'CreateInstance(...)' exception message: '" + exMSG2.Message + "'")
 
                 ' This loop polls for the instance for up to 20 x 500 ms = 10 s. m_bAutoCloseApp
-                ' is set only here, so only an instance reached this way is quit at the end.
+                ' is set only here and after CreateInstance, so only an instance this helper
+                ' started is quit at the end.
                 For i As Integer = 1 To 20
                     Try
                         Thread.Sleep(m_nCOMWaitingTime)
@@ -282,6 +284,9 @@ Class CACADProcessor
         Dim hPaper As Double
         Dim wPaper As Double
         Dim nPlotRotation As Integer
+        Dim nBackgroundPlot As Object = Nothing
+        Dim nFileDia As Object = Nothing
+        Dim nCmdDia As Object = Nothing
 
         Dim sDrwFilePath As String = GetProcessableDocumentFile(m_sDocFile)
 
@@ -290,10 +295,13 @@ Class CACADProcessor
             Return False
         End If
 
-        ' A failed open quits the application, waits m_nTimeForAppCloseWaiting * 1000 = 15000 ms,
-        ' reacquires an instance and retries the open exactly once.
+        ' A failed open quits the application if this helper started it, waits
+        ' m_nTimeForAppCloseWaiting * 1000 = 15000 ms, reacquires an instance and retries the open
+        ' exactly once.
         If Not OpenDrawing(sDrwFilePath) Then
-            CloseACADInstance()
+            If m_bAutoCloseApp Then
+                CloseACADInstance()
+            End If
             Thread.Sleep(m_nTimeForAppCloseWaiting * 1000)
             If Not RequestACADInstanceEX() Then
                 ErrorMsgToLog("ProcessACADFile() failed in RequestACADInstanceEX() call 02")
@@ -497,8 +505,12 @@ Class CACADProcessor
             Dim nVersion As Single = Convert.ToSingle(m_AcApp.Version.Substring(0, AcVersion.IndexOf(".")))
 
             ' For versions above 16 these variables are set to 0. This selects foreground plotting
-            ' and turns off file and command dialogs.
+            ' and turns off file and command dialogs. Their values are kept and written back at
+            ' cleanup.
             If nVersion > 16 Then
+                nBackgroundPlot = m_Drawing.GetVariable("BACKGROUNDPLOT")
+                nFileDia = m_Drawing.GetVariable("FILEDIA")
+                nCmdDia = m_Drawing.GetVariable("CMDDIA")
                 m_Drawing.SetVariable("BACKGROUNDPLOT", 0)
                 m_Drawing.SetVariable("FILEDIA", 0)
                 m_Drawing.SetVariable("CMDDIA", 0)
@@ -525,14 +537,20 @@ Class CACADProcessor
 
 EndProcessACADFile:
 
-        ' Cleanup runs on every path after a drawing was opened. The rotation read at the start is
-        ' written back before the drawing is closed without saving.
+        ' Cleanup runs on every path after a drawing was opened. The rotation read at the start and
+        ' the plot and dialog variables are written back before the drawing is closed without
+        ' saving.
         Try
             SpannedMsgToLog("ProcessACADFile() - Attempt to finish work")
             Thread.Sleep(m_nCOMWaitingTime)
             If Not IsNothing(itfLayout) Then
                 SpannedMsgToLog("ProcessACADFile - Attempt to restore itfLayout.PlotRotation value")
                 itfLayout.PlotRotation = nPlotRotation
+            End If
+            If Not IsNothing(nCmdDia) Then
+                m_Drawing.SetVariable("BACKGROUNDPLOT", nBackgroundPlot)
+                m_Drawing.SetVariable("FILEDIA", nFileDia)
+                m_Drawing.SetVariable("CMDDIA", nCmdDia)
             End If
             SpannedMsgToLog("ProcessACADFile - Attempt to close document")
             m_Drawing.Close(False)
@@ -541,7 +559,7 @@ EndProcessACADFile:
         Catch ex As Exception
             ErrorMsgToLog("ProcessACADFile - Close() failed! Exception message: '" + ex.Message + "'")
         End Try
-        ' The application is quit only if this helper reached it through the polling loop.
+        ' The application is quit only if this helper started it.
         If m_bAutoCloseApp Then
             CloseACADInstance()
         End If
