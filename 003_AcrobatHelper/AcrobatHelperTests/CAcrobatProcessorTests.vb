@@ -15,6 +15,12 @@ Public Class PrintedDocument
     End Sub
 End Class
 
+Public Class UnexportableDocument
+    Public Sub SaveAs(ByVal sPath As String, ByVal sFormat As String)
+        Throw New IO.IOException("The export failed.")
+    End Sub
+End Class
+
 Public Class CAcrobatProcessorTests
 
     Private Function ProcessorFor(ByVal sPagesRange As String, ByVal nCopies As Integer, ByVal bCollate As Boolean) As CAcrobatProcessor
@@ -68,6 +74,23 @@ Public Class CAcrobatProcessorTests
         processor.PrintTheDocument(New PrintParams, New PrintedDocument, 10)
 
         Assert.Equal(nPages, processor.m_ProcessedPagesCounter)
+    End Sub
+
+    <Fact>
+    Public Sub AFailedExportOverAnExistingFileKeepsItAndRemovesTheWorkFile()
+        Dim sOutFile As String = IO.Path.GetTempFileName()
+        IO.File.WriteAllText(sOutFile, "earlier export")
+        Dim processor As New CAcrobatProcessor
+        processor.m_sOutputFMT = "docx"
+        processor.m_sOutputFilePath = sOutFile
+        processor.m_bOwervriteExistingFile = True
+        Dim convert As Reflection.MethodInfo = GetType(CAcrobatProcessor).GetMethod("ConvertAcrobatFile", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+
+        Assert.False(CBool(convert.Invoke(processor, {New UnexportableDocument, 3})))
+
+        Assert.Equal("earlier export", IO.File.ReadAllText(sOutFile))
+        Assert.False(IO.File.Exists(processor.CombinePath(processor.GetHelperFolderPath(), IO.Path.GetFileName(sOutFile))))
+        IO.File.Delete(sOutFile)
     End Sub
 
 End Class

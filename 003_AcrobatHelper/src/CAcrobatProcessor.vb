@@ -7,10 +7,11 @@ Class CAcrobatProcessor
     Private Const m_sHelperID As String = "AcrobatHelper"
 
     ''' <summary>
-    ''' Numbering starts at 1, and the value is handed to pp.pageHandling unchanged.
+    ''' Numbering starts at 0, as in Acrobat's page-handling constants, and the value is handed to
+    ''' pp.pageHandling unchanged.
     ''' </summary>
     Public Enum PagesHandling
-        none = 1
+        none = 0
         fit
         shrink
         tileLarge
@@ -199,6 +200,8 @@ Class CAcrobatProcessor
             '
             ErrorMsgToLog("ProcessAcrobatFile(): 'AVDocument.GetPDDoc()' call failed! Exception message: '" & ex.Message & "'.")
 
+            vDoc.Close(True)
+            Runtime.InteropServices.Marshal.FinalReleaseComObject(vDoc)
             GoTo RELEASE_COM_DOC_DISPATCH
 
         End Try
@@ -381,7 +384,14 @@ RELEASE_COM_DOC_DISPATCH:
 
         Else
 
-            RemoveFile(sDestFilePath)
+            RemoveFile(sWorkFilePath)
+
+            ' Without overwrite the destination is the empty file that CreateUnicueFileName made.
+            If (m_bOwervriteExistingFile = False) Then
+
+                RemoveFile(sDestFilePath)
+
+            End If
 
             ErrorMsgToLog("ConvertAcrobatFile(): Document export attempt failed!'")
 
