@@ -40,9 +40,9 @@ Class CACADProcessor
     Private m_sDocFile As String
     Private m_bAutoRotate As Boolean = True
     Private m_bPlotWithLineweights As Object = True
-    Private m_nPlotType As Object = 1
+    Private m_nPlotType As Object = acExtents
     Private m_bUseStandardScale As Object = True
-    Private m_nStandardScale As Object = 0
+    Private m_nStandardScale As Object = acScaleToFit
     Private m_bCenter As Object = True
     Private m_sStyleSheet As Object = ""
     Private m_bQuietErrorMode As Object = True
@@ -53,22 +53,22 @@ Class CACADProcessor
 
     Public Function ACADHelperLoadCMD() As Boolean
         Dim bSuccess As Boolean = False
-        Dim cmdPArser As New CCmdLineParser(Environment.GetCommandLineArgs())
+        Dim cmdParser As New CCmdLineParser(Environment.GetCommandLineArgs())
 
         ' The log path is set first so every following message goes to it.
-        SetLogFilePath(cmdPArser.GetFeatureValue("-log", "no"))
+        SetLogFilePath(cmdParser.GetFeatureValue("-log", "no"))
         SpannedMsgToLog("ACADHelperLoadCMD() begins")
-        SpannedMsgToLog("ACADHelperLoadCMD() command line: " + cmdPArser.GetCommandLine())
-        SpannedMsgToLog("ACADHelperLoadCMD() parsed features list: " + cmdPArser.GetFeaturesList())
+        SpannedMsgToLog("ACADHelperLoadCMD() command line: " + cmdParser.GetCommandLine())
+        SpannedMsgToLog("ACADHelperLoadCMD() parsed features list: " + cmdParser.GetFeaturesList())
 
-        m_sHelperAction = cmdPArser.GetFeatureValue("-verb", "")
-        m_sDocFile = cmdPArser.GetFeatureValue("-src", "")
-        m_sPrinterName = cmdPArser.GetFeatureValue("-prn", "")
+        m_sHelperAction = cmdParser.GetFeatureValue("-verb", "")
+        m_sDocFile = cmdParser.GetFeatureValue("-src", "")
+        m_sPrinterName = cmdParser.GetFeatureValue("-prn", "")
         ' The defaults are one copy, auto-rotation on and centring on.
-        m_nCopiesToPrint = cmdPArser.GetIntegerFeatureValue("-copies", 1)
-        m_bAutoRotate = cmdPArser.GetBooleanFeatureValue("-autorotate", True)
-        m_bCenter = cmdPArser.GetBooleanFeatureValue("-center", True)
-        m_sStyleSheet = cmdPArser.GetFeatureValue("-ssheet", "")
+        m_nCopiesToPrint = cmdParser.GetIntegerFeatureValue("-copies", 1)
+        m_bAutoRotate = cmdParser.GetBooleanFeatureValue("-autorotate", True)
+        m_bCenter = cmdParser.GetBooleanFeatureValue("-center", True)
+        m_sStyleSheet = cmdParser.GetFeatureValue("-ssheet", "")
 
         ' Only the print verb is accepted. Any other or missing verb makes the function return
         ' False.
@@ -327,24 +327,19 @@ Class CACADProcessor
         End Try
 
         Try
-            Dim PS As Object
-            Dim MS As Object
-
             SpannedMsgToLog("ProcessACADFile(): Attempt to change itfLayout")
             ' The layout comes from whichever space is active. Any other value leaves itfLayout as
             ' Nothing and jumps to cleanup.
             Select Case nActiveSpace
                 Case acPaperSpace
                     If Marshal.IsComObject(m_Drawing.PaperSpace) Then
-                        PS = m_Drawing.PaperSpace
-                        itfLayout = PS.Layout
+                        itfLayout = m_Drawing.PaperSpace.Layout
                     Else
                         ErrorMsgToLog("ProcessACADFile() - invalid 'm_Drawing.PaperSpace' value!")
                     End If
                 Case acModelSpace
                     If Marshal.IsComObject(m_Drawing.ModelSpace) Then
-                        MS = m_Drawing.ModelSpace
-                        itfLayout = MS.Layout
+                        itfLayout = m_Drawing.ModelSpace.Layout
                     Else
                         ErrorMsgToLog("ProcessACADFile() - invalid 'm_Drawing.ModelSpace' value!")
                     End If
@@ -363,8 +358,8 @@ Class CACADProcessor
             GoTo EndProcessACADFile
         End Try
 
-        ' Starts at 0 so that cleanup writes 0 back if the rotation cannot be read.
-        nPlotRotation = 0
+        ' Starts at ac0degrees so that cleanup writes it back if the rotation cannot be read.
+        nPlotRotation = ac0degrees
         Try
             SpannedMsgToLog("ProcessACADFile(): Attempt to get drawing size")
             wDrw = m_Drawing.Width
@@ -409,8 +404,7 @@ Class CACADProcessor
             Thread.Sleep(m_nCOMWaitingTime)
 
             SpannedMsgToLog("ProcessACADFile(): 1")
-            ' With the defaults, PlotType 1 equals acExtents and StandardScale 0 equals
-            ' acScaleToFit, so the drawing extents are scaled to fit the paper.
+            ' With the defaults, the drawing extents are scaled to fit the paper.
             itfLayout.PlotWithLineweights = m_bPlotWithLineweights
             SpannedMsgToLog("ProcessACADFile(): 2")
             itfLayout.PlotType = m_nPlotType
@@ -437,8 +431,8 @@ Class CACADProcessor
             SpannedMsgToLog("ProcessACADFile(): 8")
             If m_bAutoRotate Then
                 SpannedMsgToLog("ProcessACADFile(): Autorotation block entry point")
-                Dim m_prnInfo As New CPrinterInfo
-                Dim prnPageOrientation As CPrinterInfo.PageOrientation = m_prnInfo.GetPaperOrientation(m_sPrinterName)
+                Dim prnInfo As New CPrinterInfo
+                Dim prnPageOrientation As CPrinterInfo.PageOrientation = prnInfo.GetPaperOrientation(m_sPrinterName)
                 SpannedMsgToLog("ProcessACADFile(): prnPageOrientation = " + prnPageOrientation.ToString())
                 SpannedMsgToLog("ProcessACADFile(): itfLayout.PlotRotation (before) = " + itfLayout.PlotRotation.ToString())
                 ' This paper size is read after the printer change. wPaper0 and hPaper0 hold the
@@ -470,7 +464,7 @@ Class CACADProcessor
 
                             Else
                                 If (CPrinterInfo.PageOrientation.Landscape = prnPageOrientation) Then
-                                    itfLayout.PlotRotation = 0
+                                    itfLayout.PlotRotation = ac0degrees
                                 End If
                             End If
                         Else
@@ -485,10 +479,10 @@ Class CACADProcessor
                         End If
                 End Select
 
-                ' A result of 180 degrees (value 2) is folded to 0, so this block never leaves the
-                ' plot upside down.
-                If 2 = itfLayout.PlotRotation Then
-                    itfLayout.PlotRotation = 0
+                ' A result of 180 degrees is folded to 0, so this block never leaves the plot
+                ' upside down.
+                If ac180degrees = itfLayout.PlotRotation Then
+                    itfLayout.PlotRotation = ac0degrees
                 End If
                 SpannedMsgToLog("ProcessACADFile(): itfLayout.PlotRotation (new value) = " + itfLayout.PlotRotation.ToString())
             End If
