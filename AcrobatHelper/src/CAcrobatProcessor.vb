@@ -80,9 +80,9 @@ Class CAcrobatProcessor
 
     End Function
 
-    Public Function AcrobatQuit(ByVal x As Object) As Boolean
+    Public Function AcrobatQuit(ByVal app As Object) As Boolean
 
-        x.Exit()
+        app.Exit()
 
         SpannedMsgToLog("AcrobatQuit() function succeed.")
         Return True
@@ -130,7 +130,7 @@ Class CAcrobatProcessor
 
         Dim vDoc As Object = Nothing
         Dim nPDFPages As Integer = 0
-        Dim app_jsObj As Object = Nothing
+        Dim pDoc As Object = Nothing
         '
         ' Get IDispatch interface of AcroExch.AVDoc object
         '
@@ -190,9 +190,7 @@ Class CAcrobatProcessor
 
             SpannedMsgToLog("ProcessAcrobatFile(): Attempt to call 'AVDocument.GetPDDoc()'")
 
-            ' app_jsObj holds the PDDoc returned by GetPDDoc. GetNumPages and GetJSObject are
-            ' called on it.
-            app_jsObj = vDoc.GetPDDoc()
+            pDoc = vDoc.GetPDDoc()
 
         Catch ex As Exception
             '
@@ -208,7 +206,7 @@ Class CAcrobatProcessor
 
         Try
 
-            nPDFPages = app_jsObj.GetNumPages()
+            nPDFPages = pDoc.GetNumPages()
 
         Catch ex As Exception
 
@@ -227,7 +225,7 @@ Class CAcrobatProcessor
 
             ' doc_jsObj is the JavaScript document object. getPrintParams, print and SaveAs are
             ' called on it.
-            doc_jsObj = app_jsObj.GetJSObject()
+            doc_jsObj = pDoc.GetJSObject()
 
         Catch ex As Exception
 
@@ -312,28 +310,28 @@ RELEASE_COM_DOC_DISPATCH:
     Private Function ConvertAcrobatFile(ByRef jsObj As Object, ByVal nPDFPages As Integer) As Boolean
 
         Dim bSucceed As Boolean = False
-        Dim param1 As String = ""
+        Dim sConvID As String = ""
         Dim sDestFilePath As String
         Dim sWorkFilePath As String
 
-        ' An unlisted format leaves param1 empty, and SaveAs is then called with the path alone.
+        ' An unlisted format leaves sConvID empty, and SaveAs is then called with the path alone.
         Select Case (m_sOutputFMT.ToLower)
 
-            Case "pdfa" : param1 = "com.callas.preflight.pdfa"
+            Case "pdfa" : sConvID = "com.callas.preflight.pdfa"
 
-            Case "pdfx" : param1 = "com.callas.preflight.pdfx"
+            Case "pdfx" : sConvID = "com.callas.preflight.pdfx"
 
-            Case "doc" : param1 = "com.adobe.acrobat.doc"
+            Case "doc" : sConvID = "com.adobe.acrobat.doc"
 
-            Case "docx" : param1 = "com.adobe.acrobat.docx"
+            Case "docx" : sConvID = "com.adobe.acrobat.docx"
 
-            Case "rtf" : param1 = "com.adobe.acrobat.rtf"
+            Case "rtf" : sConvID = "com.adobe.acrobat.rtf"
 
-            Case "xlsx" : param1 = "com.adobe.acrobat.xlsx"
+            Case "xlsx" : sConvID = "com.adobe.acrobat.xlsx"
 
-            Case "tiff", "tif" : param1 = "com.adobe.acrobat.tiff"
+            Case "tiff", "tif" : sConvID = "com.adobe.acrobat.tiff"
 
-            Case "html", "htm" : param1 = "com.adobe.acrobat.html"
+            Case "html", "htm" : sConvID = "com.adobe.acrobat.html"
 
         End Select
 
@@ -353,13 +351,13 @@ RELEASE_COM_DOC_DISPATCH:
 
         Try
 
-            If ("" = param1) Then
+            If ("" = sConvID) Then
 
                 jsObj.SaveAs(sWorkFilePath)
 
             Else
 
-                jsObj.SaveAs(sWorkFilePath, param1)
+                jsObj.SaveAs(sWorkFilePath, sConvID)
 
             End If
 
@@ -367,7 +365,7 @@ RELEASE_COM_DOC_DISPATCH:
 
         Catch ex As Exception
 
-            ErrorMsgToLog("ConvertAcrobatFile(): SaveAs('" & sWorkFilePath & "', '" & param1 & "') failed! Exception message: '" & ex.Message & "'")
+            ErrorMsgToLog("ConvertAcrobatFile(): SaveAs('" & sWorkFilePath & "', '" & sConvID & "') failed! Exception message: '" & ex.Message & "'")
 
         End Try
 
@@ -377,7 +375,7 @@ RELEASE_COM_DOC_DISPATCH:
             '
             ' Move file from working location to target location
             '
-            bSucceed = CBool(MoveFile(sWorkFilePath, sDestFilePath))
+            bSucceed = MoveFile(sWorkFilePath, sDestFilePath)
 
             ' Conversion counts every page of the document; the page range is not applied here.
             m_ProcessedPagesCounter += nPDFPages
@@ -410,7 +408,7 @@ RELEASE_COM_DOC_DISPATCH:
         ' A copy count below 1 is rejected before any print parameters are touched.
         If (m_nCopiesToPrint < 1) Then
 
-            ErrorMsgToLog(" PrintAcrobatFile() failed: m_nCopiesToPrint = " & CStr(m_nCopiesToPrint))
+            ErrorMsgToLog(" PrintAcrobatFile() failed: m_nCopiesToPrint = " & m_nCopiesToPrint)
 
             Return False
 
@@ -565,7 +563,7 @@ RELEASE_COM_DOC_DISPATCH:
                 For i = 0 To m_PagesRange.GetItemsQuantity - 1
 
                     ' A first page below 1 is raised to 1.
-                    nFirstPage = CInt(CMath.Maximum(1, m_PagesRange.GeItem(i).m_nFirst))
+                    nFirstPage = CMath.Maximum(1, m_PagesRange.GeItem(i).m_nFirst)
 
                     nLastPage = m_PagesRange.GeItem(i).m_nLast
 
@@ -573,7 +571,7 @@ RELEASE_COM_DOC_DISPATCH:
                     ' ranges are not printed. If that range comes first, the result stays False.
                     If (nFirstPage > nPDFPages) Then
 
-                        SpannedMsgToLog(" PrintAcrobatFile(): Pages range '" & CStr(nFirstPage) & "-" & CStr(nLastPage) & "' is out of the document!")
+                        SpannedMsgToLog(" PrintAcrobatFile(): Pages range '" & nFirstPage & "-" & nLastPage & "' is out of the document!")
 
                         Exit For
 
@@ -590,8 +588,8 @@ RELEASE_COM_DOC_DISPATCH:
                     ' Minus one is required to convert from Acrobat page numbering array
                     ' to File page numbering array
                     '
-                    pp.firstPage = CInt(nFirstPage - 1)
-                    pp.lastPage = CInt(nLastPage - 1)
+                    pp.firstPage = nFirstPage - 1
+                    pp.lastPage = nLastPage - 1
                     '
                     ' App will call 'print(pp)' several times. Every time will be oppended 1 copy of the document
                     '
