@@ -116,7 +116,7 @@ Class CCommon
     ''' before the extension: out(1).docx, out(2).docx, ... With bCreate the empty file is made, so
     ''' the name stays taken.
     ''' </summary>
-    Public Function CreateUnicueFileName(ByVal sPath As String, ByVal bCreate As Boolean) As String
+    Public Function CreateUniqueFileName(ByVal sPath As String, ByVal bCreate As Boolean) As String
         Dim sUnique As String = sPath
         Dim n As Integer = 0
         While IO.File.Exists(sUnique)

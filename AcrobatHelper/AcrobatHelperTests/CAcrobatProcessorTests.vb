@@ -83,7 +83,7 @@ Public Class CAcrobatProcessorTests
         Dim processor As New CAcrobatProcessor
         processor.m_sOutputFMT = "docx"
         processor.m_sOutputFilePath = sOutFile
-        processor.m_bOwervriteExistingFile = True
+        processor.m_bOverwriteExistingFile = True
         Dim convert As Reflection.MethodInfo = GetType(CAcrobatProcessor).GetMethod("ConvertAcrobatFile", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
 
         Assert.False(CBool(convert.Invoke(processor, {New UnexportableDocument, 3})))

@@ -26,14 +26,14 @@ Public Class CCommonTests
     End Sub
 
     <Fact>
-    Public Sub CreateUnicueFileNameNumbersTheNameUntilItIsFree()
+    Public Sub CreateUniqueFileNameNumbersTheNameUntilItIsFree()
         Dim sPath As String = IO.Path.Combine(m_sFolder, "out.docx")
 
-        Assert.Equal(sPath, m_helper.CreateUnicueFileName(sPath, False))
+        Assert.Equal(sPath, m_helper.CreateUniqueFileName(sPath, False))
         Assert.False(IO.File.Exists(sPath))
-        Assert.Equal(sPath, m_helper.CreateUnicueFileName(sPath, True))
-        Assert.Equal(IO.Path.Combine(m_sFolder, "out(1).docx"), m_helper.CreateUnicueFileName(sPath, True))
-        Assert.Equal(IO.Path.Combine(m_sFolder, "out(2).docx"), m_helper.CreateUnicueFileName(sPath, False))
+        Assert.Equal(sPath, m_helper.CreateUniqueFileName(sPath, True))
+        Assert.Equal(IO.Path.Combine(m_sFolder, "out(1).docx"), m_helper.CreateUniqueFileName(sPath, True))
+        Assert.Equal(IO.Path.Combine(m_sFolder, "out(2).docx"), m_helper.CreateUniqueFileName(sPath, False))
         Assert.True(IO.File.Exists(IO.Path.Combine(m_sFolder, "out(1).docx")))
     End Sub
 

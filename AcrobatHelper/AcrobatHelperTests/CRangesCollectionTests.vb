@@ -3,7 +3,7 @@ Public Class CRangesCollectionTests
     Private Function RangesOf(ByVal sPagesRange As String) As String()
         Dim ranges As New CRangesCollection
         ranges.Add(sPagesRange)
-        Return Enumerable.Range(0, ranges.GetItemsQuantity()).Select(Function(n) ranges.GeItem(n).m_nFirst & ".." & ranges.GeItem(n).m_nLast).ToArray()
+        Return Enumerable.Range(0, ranges.GetItemsQuantity()).Select(Function(n) ranges.GetItem(n).m_nFirst & ".." & ranges.GetItem(n).m_nLast).ToArray()
     End Function
 
     <Fact>

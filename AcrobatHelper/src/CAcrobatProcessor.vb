@@ -33,7 +33,7 @@ Class CAcrobatProcessor
 
     Public m_sOutputFMT As String = Nothing
     Public m_sOutputFilePath As String = Nothing
-    Public m_bOwervriteExistingFile As Boolean
+    Public m_bOverwriteExistingFile As Boolean
 
     Public m_sPDFFile As String
     Public m_PagesRange As CRangesCollection = New CRangesCollection
@@ -71,7 +71,7 @@ Class CAcrobatProcessor
 
         m_sOutputFMT = cmd.GetFeatureValue("-outfmt", "")
         m_sOutputFilePath = cmd.GetFeatureValue("-outfile", "")
-        m_bOwervriteExistingFile = cmd.GetBooleanFeatureValue("-overwrite", False)
+        m_bOverwriteExistingFile = cmd.GetBooleanFeatureValue("-overwrite", False)
 
         m_bOverPrint = cmd.GetBooleanFeatureValue("-overprint", False)
 
@@ -285,7 +285,7 @@ RELEASE_COM_DOC_DISPATCH:
 
         For n = 0 To m_PagesRange.GetItemsQuantity - 1
 
-            With m_PagesRange.GeItem(n)
+            With m_PagesRange.GetItem(n)
 
                 ' Only the part of each range inside 1..nPDFPages is counted, multiplied by the
                 ' copy count. Example: a 10-page document, range 8-15 and 2 copies adds 3 * 2 = 6.
@@ -339,15 +339,15 @@ RELEASE_COM_DOC_DISPATCH:
         '
         ' Verify if current 'SaveAs' mode allows file override
         '
-        If (m_bOwervriteExistingFile = False) Then
+        If (m_bOverwriteExistingFile = False) Then
 
-            sDestFilePath = CreateUnicueFileName(sDestFilePath, True)
+            sDestFilePath = CreateUniqueFileName(sDestFilePath, True)
 
         End If
 
         ' The export is first written to a unique file of the same name in the helper folder. It
         ' is then moved to the destination.
-        sWorkFilePath = CreateUnicueFileName(CombinePath(GetHelperFolderPath, GetFileNameExt(sDestFilePath)), True)
+        sWorkFilePath = CreateUniqueFileName(CombinePath(GetHelperFolderPath, GetFileNameExt(sDestFilePath)), True)
 
         Try
 
@@ -384,8 +384,8 @@ RELEASE_COM_DOC_DISPATCH:
 
             RemoveFile(sWorkFilePath)
 
-            ' Without overwrite the destination is the empty file that CreateUnicueFileName made.
-            If (m_bOwervriteExistingFile = False) Then
+            ' Without overwrite the destination is the empty file that CreateUniqueFileName made.
+            If (m_bOverwriteExistingFile = False) Then
 
                 RemoveFile(sDestFilePath)
 
@@ -563,9 +563,9 @@ RELEASE_COM_DOC_DISPATCH:
                 For i = 0 To m_PagesRange.GetItemsQuantity - 1
 
                     ' A first page below 1 is raised to 1.
-                    nFirstPage = CMath.Maximum(1, m_PagesRange.GeItem(i).m_nFirst)
+                    nFirstPage = CMath.Maximum(1, m_PagesRange.GetItem(i).m_nFirst)
 
-                    nLastPage = m_PagesRange.GeItem(i).m_nLast
+                    nLastPage = m_PagesRange.GetItem(i).m_nLast
 
                     ' The first range that starts beyond the document ends the loop, so later
                     ' ranges are not printed. If that range comes first, the result stays False.

@@ -26,7 +26,7 @@ Class CRangesCollection
         Return m_Ranges.Count
     End Function
 
-    Public Function GeItem(ByVal n As Integer) As CRange
+    Public Function GetItem(ByVal n As Integer) As CRange
         Return m_Ranges(n)
     End Function
 
